@@ -6,13 +6,13 @@ Module Module1
         If Command() <> "" Then
 
             ' Only the first space-separated word counts.
-            Dim path As String = Command().Split(" ")(0)
+            Dim word As String = Command().Split(" ")(0)
 
 
             Dim wac As New WinampController.winampcontroller
 
             ' An unrecognised word matches no case and does nothing.
-            Select Case path
+            Select Case word
                 Case "stop"
                     wac.wStop()
 
