@@ -77,7 +77,7 @@ ByVal dwFlags As Int32) As Boolean
     ''' <summary>
     ''' Used as the window class for FindWindow, not as a title.
     ''' </summary>
-    Protected m_windowName As String = "Winamp v1.x"
+    Protected m_windowClass As String = "Winamp v1.x"
     Protected m_winampPath As String
     Protected m_playlistFile As String
     '
@@ -91,23 +91,23 @@ ByVal dwFlags As Int32) As Boolean
     Sub wStop()
         ' vbNullString passes a null title, so any window of this class matches. If none exists
         ' the handle is IntPtr.Zero, the message is not delivered and no error is raised.
-        Dim hwnd As IntPtr = FindWindow(m_windowName, vbNullString)
+        Dim hwnd As IntPtr = FindWindow(m_windowClass, vbNullString)
         SendMessageA(hwnd, WM_COMMAND, WA_STOP, 0)
     End Sub
     Sub wPlay()
-        Dim hwnd As IntPtr = FindWindow(m_windowName, vbNullString)
+        Dim hwnd As IntPtr = FindWindow(m_windowClass, vbNullString)
         SendMessageA(hwnd, WM_COMMAND, WA_PLAY, 0)
     End Sub
     Sub wPause()
-        Dim hwnd As IntPtr = FindWindow(m_windowName, vbNullString)
+        Dim hwnd As IntPtr = FindWindow(m_windowClass, vbNullString)
         SendMessageA(hwnd, WM_COMMAND, WA_PAUSE, 0)
     End Sub
     Sub wNextTrack()
-        Dim hwnd As IntPtr = FindWindow(m_windowName, vbNullString)
+        Dim hwnd As IntPtr = FindWindow(m_windowClass, vbNullString)
         SendMessageA(hwnd, WM_COMMAND, WA_NEXTTRACK, 0)
     End Sub
     Sub wPreviousTrack()
-        Dim hwnd As IntPtr = FindWindow(m_windowName, vbNullString)
+        Dim hwnd As IntPtr = FindWindow(m_windowClass, vbNullString)
         SendMessageA(hwnd, WM_COMMAND, WA_PREVTRACK, 0)
     End Sub
 End Class
